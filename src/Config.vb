@@ -50,6 +50,8 @@ Public Class Config
 
             cf = CType(Ser.Deserialize(oReader), Config)
             oReader.Close()
+            ' El Set de Password cifró otra vez el valor ya cifrado del archivo: se deja como estaba.
+            If Not IsNothing(cf._Psw) Then cf._Psw = Simple3Des.DecryptData(cf._Psw)
 
             Return cf
         Catch exp As Exception

@@ -1,5 +1,7 @@
 Public NotInheritable Class Simple3Des
     Private Shared TripleDes As New System.Security.Cryptography.TripleDESCryptoServiceProvider
+    ' La clave se fija una vez, la misma en cada ejecución, para leer el CFG.xml de una ejecución anterior.
+    Private Shared ReadOnly _Ini As New Simple3Des("Dalrenix")
 
 
     Private Shared Function TruncateHash( _

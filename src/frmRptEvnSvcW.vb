@@ -142,8 +142,8 @@ Public Class frmRptEvnSvcW
         Try
 
             Dim buffer As Byte() = System.Text.Encoding.Default.GetBytes(CStr(EsOk))
-            context.Response.OutputStream.Write(buffer, 0, buffer.Length)
             context.Response.StatusCode = HttpStatusCode.OK
+            context.Response.OutputStream.Write(buffer, 0, buffer.Length)
 
             context.Response.OutputStream.Close()
 
@@ -165,8 +165,8 @@ Public Class frmRptEvnSvcW
         Try
 
             Dim buffer As Byte() = System.Text.Encoding.Default.GetBytes(CStr(Rsp))
-            context.Response.OutputStream.Write(buffer, 0, buffer.Length)
             context.Response.StatusCode = HttpStatusCode.OK
+            context.Response.OutputStream.Write(buffer, 0, buffer.Length)
 
             context.Response.OutputStream.Close()
 
@@ -188,8 +188,8 @@ Public Class frmRptEvnSvcW
         Try
 
             Dim buffer As Byte() = System.Text.Encoding.Default.GetBytes(Txt)
-            context.Response.OutputStream.Write(buffer, 0, buffer.Length)
             context.Response.StatusCode = HttpStatusCode.OK
+            context.Response.OutputStream.Write(buffer, 0, buffer.Length)
 
             context.Response.OutputStream.Close()
 
@@ -224,8 +224,8 @@ Public Class frmRptEvnSvcW
 
             Dim buffer As Byte() = System.Text.Encoding.Default.GetBytes(sb.ToString)
             Context.Response.ContentType = "text/xml; charset=utf-8 "
-            Context.Response.OutputStream.Write(buffer, 0, buffer.Length)
             Context.Response.StatusCode = HttpStatusCode.OK
+            Context.Response.OutputStream.Write(buffer, 0, buffer.Length)
 
             Context.Response.OutputStream.Close()
 
