@@ -36,6 +36,7 @@ Public Class DalrenixWS
 
         If IsNothing(_Lsn) Then Return
 
+        _Lsn.Stop()
         _Lsn.Close()
 
     End Sub

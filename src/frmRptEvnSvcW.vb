@@ -24,7 +24,13 @@ Public Class frmRptEvnSvcW
 
     End Sub
 
+    Private _EsCrg As Boolean
+
     Private Sub frmRptEvnSvcW_Load(ByVal sender As Object, ByVal e As System.EventArgs) Handles MyBase.Load
+
+        ' Mono vuelve a lanzar Load cada vez que recrea el handle (al cambiar ShowInTaskbar): se atiende una sola vez.
+        If _EsCrg Then Return
+        _EsCrg = True
 
         Try
 
@@ -36,7 +42,8 @@ Public Class frmRptEvnSvcW
             If _CFG.EsAutoIni And (Not IsNothing(_CFG.Password)) Then
 
                 SvcW_Ini()
-                WinMin()
+                ' Tras mostrarse: en Mono, minimizar y recrear el handle dentro de Load deja la ventana sin mapear.
+                Me.BeginInvoke(New MethodInvoker(AddressOf WinMin))
 
             Else
 
