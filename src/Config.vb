@@ -46,10 +46,10 @@ Public Class Config
 
         Try
             Dim Ser As New System.Xml.Serialization.XmlSerializer(GetType(Config))
-            Dim oReader As IO.TextReader = New IO.StreamReader(NomArchCFG)
+            Using oReader As IO.TextReader = New IO.StreamReader(NomArchCFG)
 
-            cf = CType(Ser.Deserialize(oReader), Config)
-            oReader.Close()
+                cf = CType(Ser.Deserialize(oReader), Config)
+            End Using
             ' El Set de Password cifró otra vez el valor ya cifrado del archivo: se deja como estaba.
             If Not IsNothing(cf._Psw) Then cf._Psw = Simple3Des.DecryptData(cf._Psw)
 

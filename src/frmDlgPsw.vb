@@ -10,7 +10,7 @@ Public Class frmDlgPsw
         Me.Close()
     End Sub
 
-    Private _Psw As String
+    Private _Psw As String = ""
     Public Property Psw() As String
         Get
             Return _Psw

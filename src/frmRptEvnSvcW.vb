@@ -498,19 +498,28 @@ Public Class frmRptEvnSvcW
                 "BasicHttpBinding_IHiCCCommunication",
                 _SvcCH)
 
-        Dim _EsOk As Boolean = _ws.ActualizarComprador(
-                PmtDic("TipoIdentificador"),
-                PmtDic("IdentificadorUsuario"),
-                PmtDic("Nombres"),
-                PmtDic("Apellidos"),
-                PmtDic("Fecha"),
-                PmtDic("IdentificadorDispositivo")
-            )
+        Try
+
+            Dim _EsOk As Boolean = _ws.ActualizarComprador(
+                    PmtDic("TipoIdentificador"),
+                    PmtDic("IdentificadorUsuario"),
+                    PmtDic("Nombres"),
+                    PmtDic("Apellidos"),
+                    PmtDic("Fecha"),
+                    PmtDic("IdentificadorDispositivo")
+                )
 
 
-        _ws.Close()
+            _ws.Close()
 
-        EsOk = _EsOk
+            EsOk = _EsOk
+
+        Catch
+
+            _ws.Abort()
+            Throw
+
+        End Try
 
 
     End Sub
@@ -538,18 +547,27 @@ Public Class frmRptEvnSvcW
             _SvcCH)
 
 
-        Dim _EsOk As Boolean = _ws.ValidacionBiometrica(
-            PmtDic("TipoIdentificador"),
-            PmtDic("IdentificadorUsuario"),
-            PmtDic("Nombres"),
-            PmtDic("Apellidos"),
-            PmtDic("Fecha"),
-            PmtDic("IdentificadorDispositivo")
-        )
+        Try
 
-        _ws.Close()
+            Dim _EsOk As Boolean = _ws.ValidacionBiometrica(
+                PmtDic("TipoIdentificador"),
+                PmtDic("IdentificadorUsuario"),
+                PmtDic("Nombres"),
+                PmtDic("Apellidos"),
+                PmtDic("Fecha"),
+                PmtDic("IdentificadorDispositivo")
+            )
 
-        EsOk = _EsOk
+            _ws.Close()
+
+            EsOk = _EsOk
+
+        Catch
+
+            _ws.Abort()
+            Throw
+
+        End Try
 
     End Sub
 
@@ -727,7 +745,7 @@ Public Class frmRptEvnSvcW
             MsgErr = "SvcW_Ini: Pre New"
 
 
-            If IsNothing(_ws) Then
+            If IsNothing(_ws) OrElse Not _ws.IsRunning Then
                 MsgErr = "SvcW_Ini: New"
                 _ws = New DalrenixWS(_Pfj)
 

@@ -66,4 +66,19 @@ Public Class PasswordTests
         End Try
     End Sub
 
+    <Fact>
+    Public Sub ContrasenaDeBloqueoVacia_SeGuardaSinCerrarElPrograma()
+        Dim Frm As frmRptEvnSvcW = Svc.Frm_Ini(Svc.PrtoLibre())
+        Try
+            Responder("")
+            Frm.mnuLock.PerformClick()
+            Dim Cf As Config = New Config().Load(Svc.NomArchCFG)
+            Assert.NotNull(Cf.Password)
+            Assert.Equal("", Simple3Des.DecryptData(Cf.Password))
+        Finally
+            Responder("")
+            Svc.Frm_Fin(Frm)
+        End Try
+    End Sub
+
 End Class
