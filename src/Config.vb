@@ -1,4 +1,4 @@
-<Seralizable()>
+<Serializable()>
 Public Class Config
     Private _EsAutoIni As Boolean
     Private _PrtoSvcW As String
@@ -81,7 +81,4 @@ Public Class Config
             MsgBox(exp.Message, MsgBoxStyle.Critical)
         End Try
     End Sub
-End Class
-
-Friend NotInheritable Class SeralizableAttribute : Inherits Attribute
 End Class
