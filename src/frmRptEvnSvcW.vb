@@ -248,8 +248,8 @@ Public Class frmRptEvnSvcW
 
     End Sub
 
-    Private Sub R(ByRef Context As HttpListenerContext,
-                  ByVal Vlr As Object)
+    Private Sub RspSOAPFmt_Escr(ByRef Context As HttpListenerContext,
+                                ByVal Vlr As Object)
 
         Try
 
