@@ -22,11 +22,11 @@ Public Class Config
         End Set
     End Property
 
-    Public Property Password() As string
+    Public Property Password() As String
         Get
             Return _Psw
         End Get
-        Set(ByVal value As string)
+        Set(ByVal value As String)
             _Psw = Simple3Des.EncryptData(value)
         End Set
     End Property
@@ -63,7 +63,6 @@ Public Class Config
         'Serializa el CFG
         Try
             Dim NomPath = My.Computer.FileSystem.GetParentPath(NomArchCFG)
-            Dim NomArch = My.Computer.FileSystem.GetName(NomArchCFG)
 
             If Not System.IO.Directory.Exists(NomPath) Then
                 System.IO.Directory.CreateDirectory(NomPath)

@@ -88,8 +88,6 @@ Public Class frmRptEvnSvcW
 
         End If
 
-        Dim _SvcCH As String = String.Format("http://{0}/HiCCCommunication.svc", _IPCH)
-
         _CFG.PrtoSvcW = txtPrto.Text
         _CFG.Save(_NomArchCFG)
 
@@ -289,7 +287,6 @@ Public Class frmRptEvnSvcW
 
     End Sub
 
-    Private context As System.Net.HttpListenerContext
     Private _IPCH As String
 
     Private Sub ws_RequestReceived(sender As Object, context As System.Net.HttpListenerContext) Handles _ws.RequestReceived
@@ -774,7 +771,6 @@ Public Class frmRptEvnSvcW
     End Sub
 
     Private _Pfj As String = "http://localhost:7777/"
-    Private _LstPfj As New List(Of String)
 
     Private Sub SvcW_Det()
 
